@@ -359,7 +359,7 @@ Public Class MainForm
                 ' date and time make 32.
                 r = Mid(reverseLog, 3, 32)
 
-                reverseLog = Mid(reverseLog, 35, Len(reverseLog) - 34)
+                reverseLog = Mid(reverseLog, 35)
                 r = StrReverse(r)
                 enltiger = Len(r)
                 ' The 32 holds only while CStr of a DateTime gives 19 characters in the current
