@@ -440,6 +440,7 @@ connectError:
             prtstatus = System.IO.Ports.SerialPort.GetPortNames()
             Label7.Text = ""
             Label7.Refresh()
+            SerialPort1.Close()
             SerialPort1.PortName = myCOMM
             Threading.Thread.Sleep(100)
             SerialPort1.Open()
@@ -520,7 +521,12 @@ connectError:
 
         If (SerialPort1.IsOpen = True) Then
 
-            GlobalRx &= SerialPort1.ReadExisting().ToString
+            Try
+                GlobalRx &= SerialPort1.ReadExisting().ToString
+            Catch ex As Exception
+                ' A lost link: Timer4's next keepalive fails and re-connects.
+                Exit Sub
+            End Try
 
             theDate = DateTime.Now
 

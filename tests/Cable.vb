@@ -41,6 +41,8 @@ Public Class Cable
         socat.Kill()
         socat.WaitForExit()
         socat = Nothing
+        File.Delete(boardEnd)
+        File.Delete(ProgramEnd)
     End Sub
 
     Private Sub Listen(port As SerialPort)
