@@ -347,6 +347,10 @@ Public Class MainForm
             For x = 18 To 9 Step -1
                 Dptr = x
 
+                ' No further LF CR means the oldest entry has been read, or the log is empty.
+                phead = InStr(reverseLog, vbLf & vbCr)
+                If (phead < 1) Then Exit For
+
                 'always serach from the end of ascending sort list
                 If (Mid(reverseLog, 1, 2) <> vbLf & vbCr) Then
                     thisEntry = thisEntry
@@ -385,9 +389,6 @@ Public Class MainForm
                 myDatbase(x) = r
                 lgStr = r & lgStr
                 lgStr = vbCrLf & lgStr
-                phead = InStr(reverseLog, vbLf & vbCr)
-                ' No further LF CR means the oldest entry has just been read.
-                If (phead < 1) Then Exit For
 
 
             Next

@@ -63,6 +63,7 @@ Public Class StartTests
         Click("AgreeButton")
         Assert.Equal("", File.ReadAllText(TagLog))
         Assert.Equal("", File.ReadAllText(ValidTags))
+        Assert.False(File.Exists(LogFolder & "\OldTagLog.txt"))
         Assert.True(Control("ListBox1").Enabled)
         Assert.False(Control("DoorEntBut").Visible)
     End Sub
