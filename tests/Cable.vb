@@ -7,7 +7,7 @@ Public Class Cable
     Private socat As Process
     Private board As SerialPort
     ''' <summary>When set, the board sends "g" until it gets "C", then answers "w".</summary>
-    Public Property Answering As Boolean
+    Private answering As Boolean
 
     Public ReadOnly Property Received As String
         Get
@@ -18,7 +18,7 @@ Public Class Cable
     End Property
 
     Public Sub Lay(Optional answering As Boolean = False)
-        Me.Answering = answering
+        Me.answering = answering
         socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & ProgramEnd & " pty,raw,echo=0,link=" & boardEnd) With {.UseShellExecute = False})
         Dim watch = Stopwatch.StartNew()
         While Not (File.Exists(boardEnd) AndAlso File.Exists(ProgramEnd)) AndAlso watch.ElapsedMilliseconds < 5000
@@ -53,10 +53,10 @@ Public Class Cable
                 SyncLock receivedText
                     receivedText.Append(text)
                 End SyncLock
-                If Answering AndAlso text.Contains("C") Then
+                If answering AndAlso text.Contains("C") Then
                     port.Write("w")
                     connected = True
-                ElseIf Answering AndAlso Not connected Then
+                ElseIf answering AndAlso Not connected Then
                     port.Write("g")
                 End If
                 Thread.Sleep(50)
