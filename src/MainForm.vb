@@ -39,8 +39,8 @@ Public Class MainForm
         ip = PortCombo.Items.Count()
         ip = ip - 1
         Try
-            ' Preselects the last listed port.
-            PortCombo.SelectedIndex = ip
+            ' Preselects the last listed port. With none listed, Items(-1) throws.
+            PortCombo.SelectedItem = PortCombo.Items(ip)
         Catch ex As Exception
             Dim response As DialogResult = MessageBox.Show("com port not detected", "warning!!!", MessageBoxButtons.OK)
             PortCombo.Text = ""
@@ -67,6 +67,7 @@ Public Class MainForm
                 SerialPort1.Close()
                 SerialPort1.BaudRate = "9600"
                 SerialPort1.PortName = CStr(PortCombo.SelectedItem)
+                myCOMM = SerialPort1.PortName
                 SerialPort1.Open()
                 ' Discards bytes buffered before the connect.
                 SerialPort1.ReadExisting()
@@ -366,8 +367,8 @@ Public Class MainForm
                 reverseLog = Mid(reverseLog, 35)
                 r = StrReverse(r)
                 enltiger = Len(r)
-                ' The 32 holds only while CStr of a DateTime gives 19 characters in the current
-                ' culture. Any slice of another length counts as corruption: the whole log is
+                ' Timer1_Tick writes the date and time in the invariant culture, always 19
+                ' characters. Any slice of another length counts as corruption: the whole log is
                 ' copied to OldTagLog.txt under a header, and globalEntryLog is emptied so the
                 ' next write to tagLog.txt starts fresh. Dptr stays at the slot reached so far.
                 If (enltiger <> 32) Then
@@ -547,7 +548,7 @@ connectError:
                     thisEntry = Mid(GlobalRx, 1, 10)   '10 hex characters to ensure leading zeros shown
                     GlobalRx = Mid(GlobalRx, ps + 1, Len(GlobalRx) - ps)
 
-                    myDatbase(Dptr) = thisEntry & " : " & CStr(theDate)
+                    myDatbase(Dptr) = thisEntry & " : " & theDate.ToString(Globalization.CultureInfo.InvariantCulture)
 
                     ' Every match writes "1" to the board. StrikerOnPeriod of 10 keeps "Relay
                     ' Activated!" up for 10 Timer2 ticks, about one second at the default 100 ms
@@ -952,23 +953,24 @@ connectError:
 
         Try
 
-            Dim searcher As New System.Management.ManagementObjectSearcher("root\cimv2", "SELECT * FROM Win32_SerialPort")
-            For Each queryObj As System.Management.ManagementObject In searcher.Get()
-                myArduinoPort = queryObj("Name")
+            Using searcher As New System.Management.ManagementObjectSearcher("root\cimv2", "SELECT * FROM Win32_SerialPort"), serialPorts = searcher.Get()
+                For Each queryObj As System.Management.ManagementObject In serialPorts
+                    myArduinoPort = queryObj("Name")
 
-                Label9.Text = "Found " + myArduinoPort
+                    Label9.Text = "Found " + myArduinoPort
 
-                Label9.Refresh()
-                Threading.Thread.Sleep(500)
+                    Label9.Refresh()
+                    Threading.Thread.Sleep(500)
 
-                ' The first port whose name contains "Arduino" wins. If none does, myArduinoPort
-                ' holds the last name seen but isConnected stays False.
-                If queryObj("Name").contains("Arduino") Then
-                    isConnected = True
-                    Exit For
-                End If
+                    ' The first port whose name contains "Arduino" wins. If none does,
+                    ' myArduinoPort holds the last name seen but isConnected stays False.
+                    If queryObj("Name").contains("Arduino") Then
+                        isConnected = True
+                        Exit For
+                    End If
 
-            Next
+                Next
+            End Using
 
         Catch e As System.Management.ManagementException
             ' Do Nothing
@@ -987,8 +989,7 @@ connectError:
         ' Example: "Arduino Uno (COM3)" has length 18 and "(COM" at 13, so Mid(s, 14, 4) gives
         ' "COM3".
         SerialPort1.PortName = Mid(myArduinoPort, phead + 1, Len(myArduinoPort) - phead - 1)
-        ' myCOMM is the port Timer4 reopens after a lost connection. Only this method sets it; the
-        ' Connect button does not.
+        ' myCOMM is the port Timer4 reopens after a lost connection; the Connect button sets it too.
         myCOMM = SerialPort1.PortName
 
         Try

@@ -20,6 +20,7 @@ Public MustInherit Class FormTest
     Protected ReadOnly Cable As New Cable()
     Private ReadOnly answerer As New System.Windows.Forms.Timer With {.Interval = 50}
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "tagtest-" & Path.GetRandomFileName())
+    Private ReadOnly culture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
 
     Protected Sub New()
         Directory.CreateDirectory(folder)
@@ -97,6 +98,7 @@ Public MustInherit Class FormTest
         answerer.Dispose()
         Form?.Dispose()
         Cable.Cut()
+        Globalization.CultureInfo.CurrentCulture = culture
         Environment.CurrentDirectory = Path.GetTempPath()
         Directory.Delete(folder, True)
     End Sub

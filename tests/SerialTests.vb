@@ -42,6 +42,8 @@ Public Class SerialTests
 
     <Fact>
     Public Sub TagsAreShownAndLoggedAlsoWhenSplit()
+        ' A 12-hour culture, whose date and time is not 19 characters long.
+        Globalization.CultureInfo.CurrentCulture = New Globalization.CultureInfo("en-US")
         MakeLogFolder()
         Cable.Lay()
         StartForm()
@@ -121,5 +123,18 @@ Public Class SerialTests
         Assert.True(WaitUntil(Function() Shown.Contains("Re-Connected!")))
         Cable.Send("0415AB12CD ")
         Assert.True(WaitUntil(Function() Control("TagTextBox").Text.Contains("0415AB12CD : ")))
+    End Sub
+
+    <Fact>
+    Public Sub ALostLinkChosenByHandIsReConnected()
+        Cable.Lay()
+        StartForm()
+        ScanAndConnect()
+        Assert.Equal("Serial Connected", Control("Label9").Text)
+
+        Cable.Cut()
+        Assert.True(WaitUntil(Function() Shown.Contains("Connection Problem - Trying to Re-connect!")))
+        Cable.Lay(answering:=True)
+        Assert.True(WaitUntil(Function() Shown.Contains("Re-Connected!")))
     End Sub
 End Class

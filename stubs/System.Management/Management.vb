@@ -28,7 +28,17 @@ Public Class ManagementObject
     End Property
 End Class
 
+' The objects that a query found. Disposing it, as a caller of WMI does, releases nothing here.
+Public Class ManagementObjectCollection
+    Inherits List(Of ManagementObject)
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+    End Sub
+End Class
+
 Public Class ManagementObjectSearcher
+    Inherits ComponentModel.Component
     Private ReadOnly className As String
 
     <DllImport("libc", SetLastError:=True)>
@@ -39,11 +49,11 @@ Public Class ManagementObjectSearcher
         className = Regex.Match(queryString, "\bFROM\s+(\w+)", RegexOptions.IgnoreCase).Groups(1).Value
     End Sub
 
-    Public Function [Get]() As List(Of ManagementObject)
+    Public Function [Get]() As ManagementObjectCollection
         If Not String.Equals(className, "Win32_SerialPort", StringComparison.OrdinalIgnoreCase) Then
             Throw New ManagementException("Invalid class")
         End If
-        Dim ports As New List(Of ManagementObject)
+        Dim ports As New ManagementObjectCollection
         For Each entry In Directory.GetFileSystemEntries(".", "COM*")
             Dim portName = Path.GetFileName(entry)
             Dim target = LinkTarget(entry)
