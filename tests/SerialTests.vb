@@ -9,6 +9,14 @@ Public Class SerialTests
         Click("ConnectButton")
     End Sub
 
+    ''' <summary>Pulls the board's lead and plugs it in again; the program re-connects.</summary>
+    Private Sub CutAndMendTheCable()
+        Cable.Cut()
+        Assert.True(WaitUntil(Function() Shown.Contains("Connection Problem - Trying to Re-connect!")))
+        Cable.Lay(answering:=True)
+        Assert.True(WaitUntil(Function() Shown.Contains("Re-Connected!")))
+    End Sub
+
     <Fact>
     Public Sub ScanPortsListsTheCableAndChoosesTheLastPort()
         Cable.Lay()
@@ -117,10 +125,7 @@ Public Class SerialTests
         StartForm()
         Assert.Equal("Connected to usb-Arduino_Uno-if00 (COM3)", Control("Label9").Text)
 
-        Cable.Cut()
-        Assert.True(WaitUntil(Function() Shown.Contains("Connection Problem - Trying to Re-connect!")))
-        Cable.Lay(answering:=True)
-        Assert.True(WaitUntil(Function() Shown.Contains("Re-Connected!")))
+        CutAndMendTheCable()
         Cable.Send("0415AB12CD ")
         Assert.True(WaitUntil(Function() Control("TagTextBox").Text.Contains("0415AB12CD : ")))
     End Sub
@@ -132,9 +137,6 @@ Public Class SerialTests
         ScanAndConnect()
         Assert.Equal("Serial Connected", Control("Label9").Text)
 
-        Cable.Cut()
-        Assert.True(WaitUntil(Function() Shown.Contains("Connection Problem - Trying to Re-connect!")))
-        Cable.Lay(answering:=True)
-        Assert.True(WaitUntil(Function() Shown.Contains("Re-Connected!")))
+        CutAndMendTheCable()
     End Sub
 End Class
