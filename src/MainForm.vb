@@ -22,7 +22,7 @@ Public Class MainForm
     Dim myCOMM As String
     Dim StrikerOnPeriod As Integer
     Dim tim3Cnt As Integer
-    Dim gg As String
+    Dim eulaText As String
     Dim formHt, formW, textbox2H, textbox2W, textbox2LocH, textbox2LocV, Tim5cntr As Integer
     Dim textbox2Vis, textbox2En, dorEntButEn, lbl1Vis As Boolean
     ''' <summary>
@@ -704,8 +704,8 @@ connectError:
             Label7.Text = ""
         End If
 
-        ' DoorEntBut_Click only fills gg and sets contractbool. This tick opens the large layout
-        ' that shows the text, within a second at the 1000 ms interval.
+        ' DoorEntBut_Click only fills eulaText and sets contractbool. This tick opens the large
+        ' layout that shows the text, within a second at the 1000 ms interval.
         If (contractbool) Then
             setUp(690, 600, 663, 492, 5, 12, 1, 1, 0, 0, 1, 1, 1, 1, 1, 0)
             Label8.Visible = False
@@ -773,134 +773,134 @@ connectError:
 
     Private Sub DoorEntBut_Click(sender As Object, e As EventArgs) Handles DoorEntBut.Click
 
-        gg = "Foreword.  This free 'demo' software is provided to show users how the ID12-LA module works and to provide 'food for thought only'." & vbCrLf
-        gg += "Never run the app except as a demo and absolutely NEVER if failure or malfunction or power drop-out may cause loss of life, injury, " & vbCrLf
-        gg += "financial loss, or consequential loss. That is just common sense. Stay smart and have fun. - George Oblalio - GarreRios -" & vbCrLf & vbCrLf & vbCrLf
-        gg += "Terms for the GarreRios free demo software Product" & vbCrLf & vbCrLf
+        eulaText = "Foreword.  This free 'demo' software is provided to show users how the ID12-LA module works and to provide 'food for thought only'." & vbCrLf
+        eulaText += "Never run the app except as a demo and absolutely NEVER if failure or malfunction or power drop-out may cause loss of life, injury, " & vbCrLf
+        eulaText += "financial loss, or consequential loss. That is just common sense. Stay smart and have fun. - George Oblalio - GarreRios -" & vbCrLf & vbCrLf & vbCrLf
+        eulaText += "Terms for the GarreRios free demo software Product" & vbCrLf & vbCrLf
 
-        gg += "IMPORTANT! Read carefully:" & vbCrLf & vbCrLf
+        eulaText += "IMPORTANT! Read carefully:" & vbCrLf & vbCrLf
 
-        gg += "This End User License Agreement ('EULA') is a legal agreement between you as licensee and GARRERIOS " & vbCrLf
-        gg += " ' or 'us' or 'we,' for software ('Product Software') of the GARRERIOS product ('Product'). By using the Product Software " & vbCrLf
-        gg += "that is embedded on the Product, you agree to be bound by the terms of this EULA between you and us." & vbCrLf & vbCrLf
+        eulaText += "This End User License Agreement ('EULA') is a legal agreement between you as licensee and GARRERIOS " & vbCrLf
+        eulaText += " ' or 'us' or 'we,' for software ('Product Software') of the GARRERIOS product ('Product'). By using the Product Software " & vbCrLf
+        eulaText += "that is embedded on the Product, you agree to be bound by the terms of this EULA between you and us." & vbCrLf & vbCrLf
 
-        gg += "THIS IS A LEGAL AGREEMENT. BY ACCESSING AND USING THE PRODUCT SOFTWARE, YOU ARE ACCEPTING AND " & vbCrLf
-        gg += "AGREEING TO THIS EULA ON BEHALF OF YOURSELF OR THE ENTITY YOU REPRESENT IN CONNECTION WITH THE " & vbCrLf
-        gg += "ACCESS. YOU REPRESENT AND WARRANT THAT YOU HAVE THE RIGHT, AUTHORITY, AND CAPACITY TO ACCEPT AND " & vbCrLf
-        gg += "AGREE TO THIS EULA ON BEHALF OF YOURSELF OR THE ENTITY YOU REPRESENT. YOU REPRESENT THAT YOU ARE " & vbCrLf
-        gg += "OF SUFFICIENT LEGAL AGE IN YOUR JURISDICTION OR RESIDENCE TO USE OR ACCESS THE PRODUCT SOFTWARE " & vbCrLf
-        gg += "AND TO ENTER INTO THIS EULA. IF YOU DO NOT AGREE WITH ANY OF THE PROVISIONS OF THESE TERMS, YOU " & vbCrLf
-        gg += "SHOULD IMMEDIATELY CEASE ACCESSING OR USING THE PRODUCT SOFTWARE." & vbCrLf
+        eulaText += "THIS IS A LEGAL AGREEMENT. BY ACCESSING AND USING THE PRODUCT SOFTWARE, YOU ARE ACCEPTING AND " & vbCrLf
+        eulaText += "AGREEING TO THIS EULA ON BEHALF OF YOURSELF OR THE ENTITY YOU REPRESENT IN CONNECTION WITH THE " & vbCrLf
+        eulaText += "ACCESS. YOU REPRESENT AND WARRANT THAT YOU HAVE THE RIGHT, AUTHORITY, AND CAPACITY TO ACCEPT AND " & vbCrLf
+        eulaText += "AGREE TO THIS EULA ON BEHALF OF YOURSELF OR THE ENTITY YOU REPRESENT. YOU REPRESENT THAT YOU ARE " & vbCrLf
+        eulaText += "OF SUFFICIENT LEGAL AGE IN YOUR JURISDICTION OR RESIDENCE TO USE OR ACCESS THE PRODUCT SOFTWARE " & vbCrLf
+        eulaText += "AND TO ENTER INTO THIS EULA. IF YOU DO NOT AGREE WITH ANY OF THE PROVISIONS OF THESE TERMS, YOU " & vbCrLf
+        eulaText += "SHOULD IMMEDIATELY CEASE ACCESSING OR USING THE PRODUCT SOFTWARE." & vbCrLf
 
-        gg += "AS DESCRIBED BELOW, SECTION 7 DESCRIBES IMPORTANT LIMITATIONS OF THE 'DEMO' PRODUCT SOFTWARE " & vbCrLf
-        gg += "ESPECIALLY IN CONNECTION WITH LIFE, SAFETY AND CRITICAL USES. PLEASE READ THESE DISCLOSURES " & vbCrLf
-        gg += "CAREFULLY, AS BY USING THE PRODUCT SOFTWARE YOU ARE ACKNOWLEDGING THEM AND ACCEPTING THEM." & vbCrLf & vbCrLf
+        eulaText += "AS DESCRIBED BELOW, SECTION 7 DESCRIBES IMPORTANT LIMITATIONS OF THE 'DEMO' PRODUCT SOFTWARE " & vbCrLf
+        eulaText += "ESPECIALLY IN CONNECTION WITH LIFE, SAFETY AND CRITICAL USES. PLEASE READ THESE DISCLOSURES " & vbCrLf
+        eulaText += "CAREFULLY, AS BY USING THE PRODUCT SOFTWARE YOU ARE ACKNOWLEDGING THEM AND ACCEPTING THEM." & vbCrLf & vbCrLf
 
-        gg += "1. License" & vbCrLf
-        gg += "Subject to the terms of this EULA, GarreRios grants to you a limited and nonexclusive license to execute or copy the object code" & vbCrLf
-        gg += "in executable form only, solely for 'DEMONSTRATION' purposes only." & vbCrLf
+        eulaText += "1. License" & vbCrLf
+        eulaText += "Subject to the terms of this EULA, GarreRios grants to you a limited and nonexclusive license to execute or copy the object code" & vbCrLf
+        eulaText += "in executable form only, solely for 'DEMONSTRATION' purposes only." & vbCrLf
 
-        gg += "2. Restrictions" & vbCrLf
-        gg += "The Product is provided free for 'demonstration purposes only'. You agree not to, and you will not permit others to:" & vbCrLf
-        gg += "(a) commercially exploit the free 'DEMO' Product Software." & vbCrLf
-        gg += "(b) copy or use the Product Software for any purpose other than as permitted in Section 1," & vbCrLf
-        gg += "(c) use the Product Software on any device or computer other than the Product that you own or control," & vbCrLf
-        gg += "(d) remove or alter any trademark, logo, copyright or other proprietary notices, legends, symbolsor labels in the Product Software, or" & vbCrLf
-        gg += "(e) modify, make derivative works of, disassemble, reverse compile or reverse engineer any part of the Product Software." & vbCrLf & vbCrLf
+        eulaText += "2. Restrictions" & vbCrLf
+        eulaText += "The Product is provided free for 'demonstration purposes only'. You agree not to, and you will not permit others to:" & vbCrLf
+        eulaText += "(a) commercially exploit the free 'DEMO' Product Software." & vbCrLf
+        eulaText += "(b) copy or use the Product Software for any purpose other than as permitted in Section 1," & vbCrLf
+        eulaText += "(c) use the Product Software on any device or computer other than the Product that you own or control," & vbCrLf
+        eulaText += "(d) remove or alter any trademark, logo, copyright or other proprietary notices, legends, symbolsor labels in the Product Software, or" & vbCrLf
+        eulaText += "(e) modify, make derivative works of, disassemble, reverse compile or reverse engineer any part of the Product Software." & vbCrLf & vbCrLf
 
-        gg += "3. Ownership" & vbCrLf
-        gg += "You do not acquire ownership of copyright, trade secrets or other intellectual property rights in any part of the Product Software by" & vbCrLf
-        gg += "virtue of this EULA. The Product Software And other intellectual property rights therein are the exclusive property of GarreRios" & vbCrLf
-        gg += "And the rights therein are the exclusive property of GarreRios . " & vbCrLf
+        eulaText += "3. Ownership" & vbCrLf
+        eulaText += "You do not acquire ownership of copyright, trade secrets or other intellectual property rights in any part of the Product Software by" & vbCrLf
+        eulaText += "virtue of this EULA. The Product Software And other intellectual property rights therein are the exclusive property of GarreRios" & vbCrLf
+        eulaText += "And the rights therein are the exclusive property of GarreRios . " & vbCrLf
 
-        gg += "The Product Software (And all copies thereof) Is freely licensed to you, Not sold, under this EULA. There are no implied licenses in " & vbCrLf
-        gg += "this EULA. " & vbCrLf
+        eulaText += "The Product Software (And all copies thereof) Is freely licensed to you, Not sold, under this EULA. There are no implied licenses in " & vbCrLf
+        eulaText += "this EULA. " & vbCrLf
 
-        gg += "4. Term And termination" & vbCrLf
-        gg += "GarreRios may terminate this EULA at any time If you breach any term(s) Of this EULA. " & vbCrLf
+        eulaText += "4. Term And termination" & vbCrLf
+        eulaText += "GarreRios may terminate this EULA at any time If you breach any term(s) Of this EULA. " & vbCrLf
 
-        gg += "5. Warranty disclaimer" & vbCrLf
-        gg += "NOTWITHSTANDING ANYTHING To THE CONTRARY And To THE MAXIMUM EXTENT PERMITTED BY LAW, " & vbCrLf
-        gg += "GARRERIOS PROVIDES THE PRODUCT SOFTWARE 'AS-IS' AND EXCLUDES ALL WARRANTIES AND CONDITIONS, " & vbCrLf
-        gg += "WHETHER EXPRESS, IMPLIED, OR STATUTORY, INCLUDING THE WARRANTIES OF MERCHANTABILITY, FITNESS FOR " & vbCrLf
-        gg += "A PARTICULAR PURPOSE, RELIABILITY, TITLE, ACCURACY, MEETING YOUR OR ANY OTHER REQUIREMENTS AND" & vbCrLf
-        gg += "NON-INFRINGEMENT OF THIRD-PARTY RIGHTS. GARRERIOS DOES NOT GUARANTEE ANY SPECIFIC RESULTS" & vbCrLf
-        gg += "FROM THE USE OF THE PRODUCT SOFTWARE. GarreRios EXCLUDES ALL WARRANTIES THAT THE PRODUCT  " & vbCrLf
-        gg += "SOFTWARE WILL BE UNINTERRUPTED, FREE OF VIRUSES OR OTHER HARMFUL CODE, TIMELY, SECURE, OR" & vbCrLf
-        gg += "ERROR-FREE." & vbCrLf
+        eulaText += "5. Warranty disclaimer" & vbCrLf
+        eulaText += "NOTWITHSTANDING ANYTHING To THE CONTRARY And To THE MAXIMUM EXTENT PERMITTED BY LAW, " & vbCrLf
+        eulaText += "GARRERIOS PROVIDES THE PRODUCT SOFTWARE 'AS-IS' AND EXCLUDES ALL WARRANTIES AND CONDITIONS, " & vbCrLf
+        eulaText += "WHETHER EXPRESS, IMPLIED, OR STATUTORY, INCLUDING THE WARRANTIES OF MERCHANTABILITY, FITNESS FOR " & vbCrLf
+        eulaText += "A PARTICULAR PURPOSE, RELIABILITY, TITLE, ACCURACY, MEETING YOUR OR ANY OTHER REQUIREMENTS AND" & vbCrLf
+        eulaText += "NON-INFRINGEMENT OF THIRD-PARTY RIGHTS. GARRERIOS DOES NOT GUARANTEE ANY SPECIFIC RESULTS" & vbCrLf
+        eulaText += "FROM THE USE OF THE PRODUCT SOFTWARE. GarreRios EXCLUDES ALL WARRANTIES THAT THE PRODUCT  " & vbCrLf
+        eulaText += "SOFTWARE WILL BE UNINTERRUPTED, FREE OF VIRUSES OR OTHER HARMFUL CODE, TIMELY, SECURE, OR" & vbCrLf
+        eulaText += "ERROR-FREE." & vbCrLf
 
-        gg += "YOU AGREE TO USE ALL PRODUCT INFORMATION (AS DEFINED BELOW), THE PRODUCT SOFTWARE, AND THE " & vbCrLf
-        gg += "PRODUCT AT YOUR OWN DISCRETION AND SOLE RISK. YOU WILL BE SOLELY RESPONSIBLE FOR (AND " & vbCrLf
-        gg += "GARRERIOS EXCLUDES) ANY AND ALL CLAIMS, LOSS, LIABILITY, OR DAMAGES, AND COSTS INCURRED OR " & vbCrLf
-        gg += "SUFFERED BY YOU INCLUDING WITHOUT LIMITATION TO YOUR ELECTRICAL SYSTEM, SOLAR ELECTRICITY SYSTEM," & vbCrLf
-        gg += "HVAC SYSTEM, LIGHTING, PLUMBING, HOME, PRODUCT, OTHER PERIPHERALS CONNECTED DIRECTLY OF " & vbCrLf
-        gg += "INDIRECTLY TO THE PRODUCT, COMPUTER, MOBILE DEVICE, AND ALL OTHER ITEMS AND PETS IN YOUR HOME, " & vbCrLf
-        gg += "RESULTING FROM YOUR USE OR MISUSE OR INABILITY TO USE THE PRODUCT INFORMATION, PRODUCT SOFTWARE, " & vbCrLf
-        gg += "OR PRODUCT." & vbCrLf
+        eulaText += "YOU AGREE TO USE ALL PRODUCT INFORMATION (AS DEFINED BELOW), THE PRODUCT SOFTWARE, AND THE " & vbCrLf
+        eulaText += "PRODUCT AT YOUR OWN DISCRETION AND SOLE RISK. YOU WILL BE SOLELY RESPONSIBLE FOR (AND " & vbCrLf
+        eulaText += "GARRERIOS EXCLUDES) ANY AND ALL CLAIMS, LOSS, LIABILITY, OR DAMAGES, AND COSTS INCURRED OR " & vbCrLf
+        eulaText += "SUFFERED BY YOU INCLUDING WITHOUT LIMITATION TO YOUR ELECTRICAL SYSTEM, SOLAR ELECTRICITY SYSTEM," & vbCrLf
+        eulaText += "HVAC SYSTEM, LIGHTING, PLUMBING, HOME, PRODUCT, OTHER PERIPHERALS CONNECTED DIRECTLY OF " & vbCrLf
+        eulaText += "INDIRECTLY TO THE PRODUCT, COMPUTER, MOBILE DEVICE, AND ALL OTHER ITEMS AND PETS IN YOUR HOME, " & vbCrLf
+        eulaText += "RESULTING FROM YOUR USE OR MISUSE OR INABILITY TO USE THE PRODUCT INFORMATION, PRODUCT SOFTWARE, " & vbCrLf
+        eulaText += "OR PRODUCT." & vbCrLf
 
-        gg += "NOTHING IN THIS EULA EXCLUDES, RESTRICTS OR MODIFIES ANY RIGHT OR REMEDY, OR ANY GUARANTEE, " & vbCrLf
-        gg += "WARRANTY OR OTHER TERM IMPLIED OR IMPOSED BY LEGISLATION WHICH CANNOT BE LAWFULLY EXCLUDED OR " & vbCrLf
-        gg += "LIMITED (EACH A NON-EXCLUDABLE TERM). SUCH LEGISLATION INCLUDES THE AUSTRALIAN CONSUMER LAW WHICH" & vbCrLf
-        gg += "CONTAINS GUARANTEES THAT PROTECT THE PURCHASERS OF GOODS OR SERVICES IN CERTAIN CIRCUMSTANCES. " & vbCrLf
+        eulaText += "NOTHING IN THIS EULA EXCLUDES, RESTRICTS OR MODIFIES ANY RIGHT OR REMEDY, OR ANY GUARANTEE, " & vbCrLf
+        eulaText += "WARRANTY OR OTHER TERM IMPLIED OR IMPOSED BY LEGISLATION WHICH CANNOT BE LAWFULLY EXCLUDED OR " & vbCrLf
+        eulaText += "LIMITED (EACH A NON-EXCLUDABLE TERM). SUCH LEGISLATION INCLUDES THE AUSTRALIAN CONSUMER LAW WHICH" & vbCrLf
+        eulaText += "CONTAINS GUARANTEES THAT PROTECT THE PURCHASERS OF GOODS OR SERVICES IN CERTAIN CIRCUMSTANCES. " & vbCrLf
 
-        gg += "SUBJECT TO GARRERIO'S OBLIGATIONS UNDER THE NON EXCLUDABLE TERMS AND TO THE FULLEST EXTENT" & vbCrLf
-        gg += "PERMISSIBLE BY LAW, GARRERIOS EXPRESSLY DISCLAIMS ALL WARRANTIES OF ANY KIND WITH RESPECT " & vbCrLf
-        gg += "TO THE PRODUCT SOFTWARE AND PRODUCT, WHETHER EXPRESS, IMPLIED, STATUTORY, OR ARISING OUT OF " & vbCrLf
-        gg += "COURSE OF PERFORMANCE, COURSE OF DEALING OR USAGE OF TRADE, INCLUDING ANY WARRANTIES OF " & vbCrLf
-        gg += "MERCHANTABILITY, FITNESS FOR A PARTICULAR PURPOSE, SATISFACTORY QUALITY, ACCURACY, TITLE OR " & vbCrLf
-        gg += "NON-INFRINGEMENT." & vbCrLf & vbCrLf
+        eulaText += "SUBJECT TO GARRERIO'S OBLIGATIONS UNDER THE NON EXCLUDABLE TERMS AND TO THE FULLEST EXTENT" & vbCrLf
+        eulaText += "PERMISSIBLE BY LAW, GARRERIOS EXPRESSLY DISCLAIMS ALL WARRANTIES OF ANY KIND WITH RESPECT " & vbCrLf
+        eulaText += "TO THE PRODUCT SOFTWARE AND PRODUCT, WHETHER EXPRESS, IMPLIED, STATUTORY, OR ARISING OUT OF " & vbCrLf
+        eulaText += "COURSE OF PERFORMANCE, COURSE OF DEALING OR USAGE OF TRADE, INCLUDING ANY WARRANTIES OF " & vbCrLf
+        eulaText += "MERCHANTABILITY, FITNESS FOR A PARTICULAR PURPOSE, SATISFACTORY QUALITY, ACCURACY, TITLE OR " & vbCrLf
+        eulaText += "NON-INFRINGEMENT." & vbCrLf & vbCrLf
 
-        gg += "'6. Limitation of liability'" & vbCrLf
-        gg += "SUBJECT TO THE OBLIGATIONS OF GARRERIOS UNDER THE NON-EXCLUDABLE TERMS AND TO THE FULLEST " & vbCrLf
-        gg += "EXTENT PERMISSIBLE BY LAW, NEITHER GARRERIOS NOR GARRERIOS'S SUPPLIERS WILL BE LIABLE " & vbCrLf
-        gg += "(WHETHER IN CONTRACT, NEGLIGENCE OR OTHERWISE) TO YOU OR ANY THIRD PARTY;" & vbCrLf
-        gg += "(A) FOR ANY INDIRECT, CONSEQUENTIAL, EXEMPLARY, PUNITIVE, SPECIAL, OR INCIDENTAL DAMAGES, INCLUDING ANY " & vbCrLf
-        gg += "DAMAGES (WHETHER DIRECT OR INDIRECT) FOR LOST DATA OR LOST REVENUE OR PROFITS, " & vbCrLf
-        gg += "ARISING FROM OR RELATING TO THE PRODUCTS OR PRODUCT SOFTWARE, EVEN IF GARRERIOS KNEW OR SHOULD" & vbCrLf
-        gg += "HAVE KNOWN OF THE POSSIBILITY OF SUCH DAMAGES,) OR" & vbCrLf
-        gg += "(B) FOR ANY INDIRECT, CONSEQUENTIAL, EXEMPLARY, PUNITIVE, SPECIAL, OR INCIDENTAL DAMAGES, INCLUDING ANY " & vbCrLf
-        gg += "DAMAGES(WHETHER DIRECT Or INDIRECT) In Each Case, ARISING OUT Of THE USE Or INABILITY To USE THE PRODUCT" & vbCrLf
-        gg += "SOFTWARE Or PRODUCT, EVEN If GARRERIOS HAS BEEN ADVISED Of THE POSSIBILITY Of SUCH DAMAGES Or If " & vbCrLf
-        gg += "SUCH DAMAGES ARE FORESEEABLE. SUBJECT To THE OBLIGATIONS Of GARRERIOS UNDER THE NON-EXCLUDABLE " & vbCrLf
-        gg += "TERMS And To THE FULLEST EXTENT PERMISSIBLE BY LAW, In NO Event WILL GARRERIOS'S LIABILITY FOR ALL" & vbCrLf
-        gg += "DAMAGES EXCEED THE AMOUNT ACTUALLY PAID BY YOU TO GARRERIOS Or GARRERIOS'S AUTHORIZED " & vbCrLf
-        gg += "RESELLER FOR THE PRODUCT SOFTWARE. THIS LIMITATION Is CUMULATIVE And WILL Not BE INCREASED BY THE " & vbCrLf
-        gg += "EXISTENCE OF MORE THAN ONE INCIDENT Or CLAIM. GARRERIOS DISCLAIMS ALL LIABILITY OF ANY KIND OF ID" & vbCrLf
-        gg += "INNOVATIONS." & vbCrLf & vbCrLf
+        eulaText += "'6. Limitation of liability'" & vbCrLf
+        eulaText += "SUBJECT TO THE OBLIGATIONS OF GARRERIOS UNDER THE NON-EXCLUDABLE TERMS AND TO THE FULLEST " & vbCrLf
+        eulaText += "EXTENT PERMISSIBLE BY LAW, NEITHER GARRERIOS NOR GARRERIOS'S SUPPLIERS WILL BE LIABLE " & vbCrLf
+        eulaText += "(WHETHER IN CONTRACT, NEGLIGENCE OR OTHERWISE) TO YOU OR ANY THIRD PARTY;" & vbCrLf
+        eulaText += "(A) FOR ANY INDIRECT, CONSEQUENTIAL, EXEMPLARY, PUNITIVE, SPECIAL, OR INCIDENTAL DAMAGES, INCLUDING ANY " & vbCrLf
+        eulaText += "DAMAGES (WHETHER DIRECT OR INDIRECT) FOR LOST DATA OR LOST REVENUE OR PROFITS, " & vbCrLf
+        eulaText += "ARISING FROM OR RELATING TO THE PRODUCTS OR PRODUCT SOFTWARE, EVEN IF GARRERIOS KNEW OR SHOULD" & vbCrLf
+        eulaText += "HAVE KNOWN OF THE POSSIBILITY OF SUCH DAMAGES,) OR" & vbCrLf
+        eulaText += "(B) FOR ANY INDIRECT, CONSEQUENTIAL, EXEMPLARY, PUNITIVE, SPECIAL, OR INCIDENTAL DAMAGES, INCLUDING ANY " & vbCrLf
+        eulaText += "DAMAGES(WHETHER DIRECT Or INDIRECT) In Each Case, ARISING OUT Of THE USE Or INABILITY To USE THE PRODUCT" & vbCrLf
+        eulaText += "SOFTWARE Or PRODUCT, EVEN If GARRERIOS HAS BEEN ADVISED Of THE POSSIBILITY Of SUCH DAMAGES Or If " & vbCrLf
+        eulaText += "SUCH DAMAGES ARE FORESEEABLE. SUBJECT To THE OBLIGATIONS Of GARRERIOS UNDER THE NON-EXCLUDABLE " & vbCrLf
+        eulaText += "TERMS And To THE FULLEST EXTENT PERMISSIBLE BY LAW, In NO Event WILL GARRERIOS'S LIABILITY FOR ALL" & vbCrLf
+        eulaText += "DAMAGES EXCEED THE AMOUNT ACTUALLY PAID BY YOU TO GARRERIOS Or GARRERIOS'S AUTHORIZED " & vbCrLf
+        eulaText += "RESELLER FOR THE PRODUCT SOFTWARE. THIS LIMITATION Is CUMULATIVE And WILL Not BE INCREASED BY THE " & vbCrLf
+        eulaText += "EXISTENCE OF MORE THAN ONE INCIDENT Or CLAIM. GARRERIOS DISCLAIMS ALL LIABILITY OF ANY KIND OF ID" & vbCrLf
+        eulaText += "INNOVATIONS." & vbCrLf & vbCrLf
 
-        gg += "7. Indemnity" & vbCrLf
-        gg += "YOU INDEMNIFY, DEFEND AND HOLD HARMLESS GARRERIOS ITS ASSOCIATED AND RELATED ENTITIES, AGENTS, " & vbCrLf
-        gg += "EMPLOYEES, OFFICEHOLDERS And/Or SUPPLIERS IN RESPECT OF ALL ACTIONS, CLAIMS,PROCEEDINGS,DEMANDS, " & vbCrLf
-        gg += "LIABILITIES, LOSSES, DAMAGES, EXPENSES And COSTS INCLUDING LEGAL FEES On A FULL INDEMNITY BASIS, IN " & vbCrLf
-        gg += "CONNECTION WITH ANY OF THE FOLLOWING:" & vbCrLf
-        gg += "     a. any breach of this EULA by you;" & vbCrLf
-        gg += "     b. your negligent acts Or omissions; Or" & vbCrLf
-        gg += "     c. your use of the Product Software Or Product, including any third-party claims made in " & vbCrLf
-        gg += "        connection with, Or arising out of, your use of the Product Software Or Product." & vbCrLf & vbCrLf
+        eulaText += "7. Indemnity" & vbCrLf
+        eulaText += "YOU INDEMNIFY, DEFEND AND HOLD HARMLESS GARRERIOS ITS ASSOCIATED AND RELATED ENTITIES, AGENTS, " & vbCrLf
+        eulaText += "EMPLOYEES, OFFICEHOLDERS And/Or SUPPLIERS IN RESPECT OF ALL ACTIONS, CLAIMS,PROCEEDINGS,DEMANDS, " & vbCrLf
+        eulaText += "LIABILITIES, LOSSES, DAMAGES, EXPENSES And COSTS INCLUDING LEGAL FEES On A FULL INDEMNITY BASIS, IN " & vbCrLf
+        eulaText += "CONNECTION WITH ANY OF THE FOLLOWING:" & vbCrLf
+        eulaText += "     a. any breach of this EULA by you;" & vbCrLf
+        eulaText += "     b. your negligent acts Or omissions; Or" & vbCrLf
+        eulaText += "     c. your use of the Product Software Or Product, including any third-party claims made in " & vbCrLf
+        eulaText += "        connection with, Or arising out of, your use of the Product Software Or Product." & vbCrLf & vbCrLf
 
-        gg += "8. Limitations Of product software" & vbCrLf
-        gg += "You acknowledge that the Products And Product Software are for demonstration only And Not certified For emergency response." & vbCrLf
-        gg += "All Product Information Is provided 'as is' and 'as available'. We cannot guarantee that it is correct or up to date.  " & vbCrLf & vbCrLf
+        eulaText += "8. Limitations Of product software" & vbCrLf
+        eulaText += "You acknowledge that the Products And Product Software are for demonstration only And Not certified For emergency response." & vbCrLf
+        eulaText += "All Product Information Is provided 'as is' and 'as available'. We cannot guarantee that it is correct or up to date.  " & vbCrLf & vbCrLf
 
-        gg += "9. Export compliance" & vbCrLf
-        gg += "The Product Software And related technology may be subject To export Or import regulations in other countries. You agree To strictly" & vbCrLf
-        gg += "comply With all such laws And regulations And acknowledge that you have the responsibility To obtain authorization To export, Or " & vbCrLf
-        gg += "import the Product Software And related technology, As may be required. You will indemnify And hold GARRERIOS harmless from " & vbCrLf
-        gg += "all claims, losses, liabilities, damages, fines, penalties, costs And expenses (including attorney's fees) arising from or" & vbCrLf
-        gg += "relating breach by you of your obligations under this section." & vbCrLf & vbCrLf
+        eulaText += "9. Export compliance" & vbCrLf
+        eulaText += "The Product Software And related technology may be subject To export Or import regulations in other countries. You agree To strictly" & vbCrLf
+        eulaText += "comply With all such laws And regulations And acknowledge that you have the responsibility To obtain authorization To export, Or " & vbCrLf
+        eulaText += "import the Product Software And related technology, As may be required. You will indemnify And hold GARRERIOS harmless from " & vbCrLf
+        eulaText += "all claims, losses, liabilities, damages, fines, penalties, costs And expenses (including attorney's fees) arising from or" & vbCrLf
+        eulaText += "relating breach by you of your obligations under this section." & vbCrLf & vbCrLf
 
-        gg += "10. Entire agreement" & vbCrLf
-        gg += "This EULA constitutes the entire Contract between you and GarreRios, unless otherwise epressly agreed to in writing by ID" & vbCrLf
-        gg += "INNOVATIONS." & vbCrLf & vbCrLf
+        eulaText += "10. Entire agreement" & vbCrLf
+        eulaText += "This EULA constitutes the entire Contract between you and GarreRios, unless otherwise epressly agreed to in writing by ID" & vbCrLf
+        eulaText += "INNOVATIONS." & vbCrLf & vbCrLf
 
-        gg += "11. Severability" & vbCrLf
-        gg += "In the event that a term of the EULA is declared or found to be illegal by any court, such term shall be read down, and should the term" & vbCrLf
-        gg += "Not be able To be read down, Void With respect To the jurisdiction Of that court Or tribunal And all the remaining terms Of the EULA" & vbCrLf
-        gg += "shall remain In force And correct." & vbCrLf & vbCrLf
+        eulaText += "11. Severability" & vbCrLf
+        eulaText += "In the event that a term of the EULA is declared or found to be illegal by any court, such term shall be read down, and should the term" & vbCrLf
+        eulaText += "Not be able To be read down, Void With respect To the jurisdiction Of that court Or tribunal And all the remaining terms Of the EULA" & vbCrLf
+        eulaText += "shall remain In force And correct." & vbCrLf & vbCrLf
 
-        gg += "12. Jurisdiction And applicable law" & vbCrLf
-        gg += "This Agreement Is governed by And construed In accordance With the laws Of the State Of Western Autralia, Australia." & "If a dispute " & vbCrLf
-        gg += "arises From this EULA, you agree To submit To the non-exclusive jurisdiction Of the courts Of Western Autralia, Australia." & vbCrLf & vbCrLf
+        eulaText += "12. Jurisdiction And applicable law" & vbCrLf
+        eulaText += "This Agreement Is governed by And construed In accordance With the laws Of the State Of Western Autralia, Australia." & "If a dispute " & vbCrLf
+        eulaText += "arises From this EULA, you agree To submit To the non-exclusive jurisdiction Of the courts Of Western Autralia, Australia." & vbCrLf & vbCrLf
         contractbool = True
 
     End Sub
@@ -923,9 +923,9 @@ connectError:
         AgreeButton.Enabled = yesBtnEn
         AgreeButton.Visible = yesBtnVis
         ListBox1.Visible = listbox1vis
-        ' TextBox2 is always reloaded with gg, so it stays empty until DoorEntBut_Click has filled
-        ' gg.
-        TextBox2.Text = gg
+        ' TextBox2 is always reloaded with eulaText, so it stays empty until DoorEntBut_Click has
+        ' filled it.
+        TextBox2.Text = eulaText
         Label1.Visible = lbl1Vis
         Label9.Visible = lbl9vis
 
