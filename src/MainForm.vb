@@ -274,7 +274,7 @@ Public Class MainForm
         Dim ps As Integer
         Dim myEntry As String
         Dim r As String
-        Dim enltiger As Integer
+        Dim entryLength As Integer
         Dim reverseLog As String = StrReverse(globalEntryLog) 'To make serch easier. must re-reverse each entry
 
         Try
@@ -293,8 +293,8 @@ Public Class MainForm
 
                 reverseLog = Mid(reverseLog, 35, Len(reverseLog) - 34)
                 r = StrReverse(r)
-                enltiger = Len(r)
-                If (enltiger <> 32) Then
+                entryLength = Len(r)
+                If (entryLength <> 32) Then
                     TagTextBox.Text = "Warning - Log file corrupt. I will try to save the old log as 'OldTagLog.txt' and save new entries in 'tagLog.txt'"
                     Try
                         If (Not File.Exists(logPath + "\OldTagLog.txt")) Then
@@ -304,7 +304,7 @@ Public Class MainForm
                         File.WriteAllText(logPath + "\OldTagLog.txt", globalEntryLog)
                         globalEntryLog = ""
                     Catch ex As Exception
-                        enltiger = enltiger
+                        entryLength = entryLength
                     End Try
 
                     Exit Function
@@ -339,7 +339,7 @@ Public Class MainForm
         Dim ps As Integer
         Dim myEntry As String
         Dim r As String
-        Dim enltiger As Integer
+        Dim entryLength As Integer
         Dim reverseLog As String = StrReverse(globalEntryLog) 'To make serch easier. must re-reverse each entry
 
         Try
@@ -366,12 +366,12 @@ Public Class MainForm
 
                 reverseLog = Mid(reverseLog, 35)
                 r = StrReverse(r)
-                enltiger = Len(r)
+                entryLength = Len(r)
                 ' Timer1_Tick writes the date and time in the invariant culture, always 19
                 ' characters. Any slice of another length counts as corruption: the whole log is
                 ' copied to OldTagLog.txt under a header, and globalEntryLog is emptied so the
                 ' next write to tagLog.txt starts fresh. Dptr stays at the slot reached so far.
-                If (enltiger <> 32) Then
+                If (entryLength <> 32) Then
                     TagTextBox.Text = "Warning - Log file corrupt. I will try to save the old log as 'OldTagLog.txt' and save new entries in 'tagLog.txt'"
                     Try
                         If (Not File.Exists(logPath + "\OldTagLog.txt")) Then
@@ -381,7 +381,7 @@ Public Class MainForm
                         File.WriteAllText(logPath + "\OldTagLog.txt", globalEntryLog)
                         globalEntryLog = ""
                     Catch ex As Exception
-                        enltiger = enltiger
+                        entryLength = entryLength
                     End Try
 
                     Exit Function
