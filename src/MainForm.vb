@@ -42,7 +42,7 @@ Public Class MainForm
             ' Preselects the last listed port. With none listed, Items(-1) throws.
             PortCombo.SelectedItem = PortCombo.Items(ip)
         Catch ex As Exception
-            Dim response As DialogResult = MessageBox.Show("com port not detected", "warning!!!", MessageBoxButtons.OK)
+            MessageBox.Show("com port not detected", "warning!!!", MessageBoxButtons.OK)
             PortCombo.Text = ""
             PortCombo.Items.Clear()
             Form1_Load(Me, e)
@@ -65,7 +65,7 @@ Public Class MainForm
             Try
                 ' PortName cannot change while the port is open, so it is closed first.
                 SerialPort1.Close()
-                SerialPort1.BaudRate = "9600"
+                SerialPort1.BaudRate = 9600
                 SerialPort1.PortName = CStr(PortCombo.SelectedItem)
                 myCOMM = SerialPort1.PortName
                 SerialPort1.Open()
@@ -79,7 +79,7 @@ Public Class MainForm
                 SerialPort1.Write("C")
                 Threading.Thread.Sleep(1000)
                 SerialPort1.Write("f")
-                Dim readRx As String = SerialPort1.ReadExisting().ToString
+                SerialPort1.ReadExisting()
 
                 Label9.Text = "Serial Connected"
                 Timer4.Enabled = True
@@ -117,7 +117,7 @@ Public Class MainForm
                 ' The folder and both empty files are made only when the folder is missing; an
                 ' existing folder is left as it is.
                 If (Not Directory.Exists(logPath)) Then
-                    Dim di As DirectoryInfo = Directory.CreateDirectory(logPath)
+                    Directory.CreateDirectory(logPath)
                     File.Create(logPath + "\tagLog.txt").Dispose()
                     File.Create(logPath + "\validTag.txt").Dispose()
                     DoorEntBut.Text = "Tag Entry logger working!"
@@ -411,7 +411,6 @@ Public Class MainForm
     ''' </summary>
     Private Sub Timer4_Tick(sender As Object, e As EventArgs) Handles Timer4.Tick
         Static flsh As Boolean
-        Dim prtstatus() As String
         Dim i As Integer
         Dim readRx As String
 
@@ -439,7 +438,6 @@ connectError:
         Threading.Thread.Sleep(1000)
         Try
 
-            prtstatus = System.IO.Ports.SerialPort.GetPortNames()
             Label7.Text = ""
             Label7.Refresh()
             SerialPort1.Close()
@@ -448,25 +446,25 @@ connectError:
             SerialPort1.Open()
 
             Threading.Thread.Sleep(1000)
-            readRx = SerialPort1.ReadExisting().ToString
+            readRx = SerialPort1.ReadExisting()
 
             ' Same handshake as connectToArduino: first a 'g', then "C" and a wait for 'w' of
             ' about 101 × 55 ms.
             If InStr(readRx, "g", CompareMethod.Binary) > 0 Then
                 SerialPort1.Write("C")
                 Threading.Thread.Sleep(100)
-                readRx = SerialPort1.ReadExisting().ToString
+                readRx = SerialPort1.ReadExisting()
                 For i = 0 To 100
                     If InStr(readRx, "w", CompareMethod.Binary) > 0 Then
                         Label7.Text = "Re-Connected!"
                         Label7.Refresh()
                         Threading.Thread.Sleep(1000)
                         Label9.Visible = True
-                        readRx = SerialPort1.ReadExisting().ToString
+                        readRx = SerialPort1.ReadExisting()
                         Exit For
                     End If
                     Threading.Thread.Sleep(55)
-                    readRx = SerialPort1.ReadExisting().ToString
+                    readRx = SerialPort1.ReadExisting()
                 Next
             End If
         Catch ex As Exception
@@ -524,7 +522,7 @@ connectError:
         If (SerialPort1.IsOpen = True) Then
 
             Try
-                GlobalRx &= SerialPort1.ReadExisting().ToString
+                GlobalRx &= SerialPort1.ReadExisting()
             Catch ex As Exception
                 ' A lost link: Timer4's next keepalive fails and re-connects.
                 Exit Sub
@@ -638,15 +636,12 @@ connectError:
         Dim i As Integer
         Dim compStr As String
         Dim compHex As Integer
-        Dim compHexStr As String
 
         'Validating that the input string is a valid hex tag
         Try
             For i = 1 To 10
                 compStr = Mid(myStr, i, 1)
                 compHex = System.Convert.ToInt32(compStr, 16)
-
-                compHexStr = Hex(compHex)
 
                 ' Hex returns upper case, matching the upper-cased input, so only a digit that
                 ' comes back unchanged passes. A non-hex character throws and lands in the Catch.
@@ -1003,7 +998,7 @@ connectError:
 
         ' Waits up to 100 polls 55 ms apart, about 5.5 s, for a 'g' before closing the port.
         For i = 1 To 100
-            readRx = SerialPort1.ReadExisting().ToString
+            readRx = SerialPort1.ReadExisting()
             phead = InStr(readRx, "g", CompareMethod.Binary)
             If (phead > 0) Then Exit For
             Threading.Thread.Sleep(55)
@@ -1034,17 +1029,16 @@ connectError:
         ' Up to 101 polls 55 ms apart, about 5.6 s, for 'w'. If it never comes, the port stays
         ' open and Timer1 keeps reading, but Timer4's keepalive is switched off.
         For i = 0 To 100
-            readRx = SerialPort1.ReadExisting().ToString
+            readRx = SerialPort1.ReadExisting()
 
             If InStr(readRx, "w", CompareMethod.Binary) > 0 Then
                 Label9.Text = "Connected to " & myArduinoPort
-                Dim d As String
                 TagTextBox.Text &= vbCrLf
 
                 SerialPort1.Write("f")
 
                 Threading.Thread.Sleep(200)
-                d = SerialPort1.ReadExisting().ToString
+                SerialPort1.ReadExisting()
                 'wait for startup Tx
 
                 Timer4.Enabled = True
