@@ -1,5 +1,5 @@
-' Jobs 5 to 9 and 13: the serial port, the search for the Arduino, tags, the relay and the
-' re-connect, with the test playing the board on the far end of the cable.
+' The serial port, the search for the Arduino, tags, the relay and the re-connect, with the
+' test playing the board on the far end of the cable.
 Public Class SerialTests
     Inherits FormTest
 

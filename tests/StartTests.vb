@@ -1,4 +1,4 @@
-' Jobs 1 to 4: the start, the demo terms, declining and agreeing.
+' The start, the demo terms, declining and agreeing.
 Public Class StartTests
     Inherits FormTest
 

@@ -1,4 +1,4 @@
-' Jobs 10 to 12: the valid tag list and the saved log, as loaded, added to and removed from.
+' The valid tag list and the saved log, as loaded, added to and removed from.
 Public Class ValidTagTests
     Inherits FormTest
 
