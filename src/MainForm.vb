@@ -269,10 +269,8 @@ Public Class MainForm
     ''' and in showing a warning on an unexpected error.
     ''' </summary>
     Function fillTagLog2()
-        Dim lgStr, au, thisEntry As String
+        Dim lgStr, thisEntry As String
         Dim phead As Integer
-        Dim ps As Integer
-        Dim myEntry As String
         Dim r As String
         Dim entryLength As Integer
         Dim reverseLog As String = StrReverse(globalEntryLog) 'To make serch easier. must re-reverse each entry
@@ -334,10 +332,8 @@ Public Class MainForm
     ''' first; each slice is reversed back.
     ''' </summary>
     Function fillTagLog()
-        Dim lgStr, au, thisEntry As String
+        Dim lgStr, thisEntry As String
         Dim phead As Integer
-        Dim ps As Integer
-        Dim myEntry As String
         Dim r As String
         Dim entryLength As Integer
         Dim reverseLog As String = StrReverse(globalEntryLog) 'To make serch easier. must re-reverse each entry
@@ -510,8 +506,6 @@ connectError:
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
-
-        Dim readRx As String
 
         Dim relPtr As Integer
         Dim theDate As DateTime
